@@ -1,0 +1,33 @@
+Namespace Wacom.Signature.SDK
+Friend Class Signature_SDK_Window
+
+    ''' <summary>
+    ''' Stays Nothing until a capture stores an image. saveSignature treats Nothing as no signature.
+    ''' </summary>
+    Private m_signature As Bitmap = Nothing
+    Private m_prompt As String = ""
+
+    Public Sub New()
+        InitializeComponent()
+        ' The control is configured here because InitializeComponent has just created AxSigCtl1.
+        AxSigCtl1.Licence = "<SIGNATURE_SDK_LICENCE_KEY>"
+        AxSigCtl1.ShowWho = Florentis.ShowText.ShowTextNone
+        AxSigCtl1.ShowWhen = Florentis.ShowText.ShowTextNone
+    End Sub
+
+    Public ReadOnly Property signature As Bitmap
+        Get
+            Return m_signature
+        End Get
+    End Property
+
+    Public Property prompt As String
+        Get
+            Return m_prompt
+        End Get
+        Set(value As String)
+            m_prompt = value
+        End Set
+    End Property
+End Class
+End Namespace
