@@ -24,5 +24,6 @@ namespace SIGNCAPLib
         /// </summary>
         [DispId(5), MethodImpl(MethodImplOptions.InternalCall)]
         public virtual extern void ST_TwainSetParameter(int nDocFormat, int nColor, int nDpi, int x1, int y1, int x2, int y2, int nnThreshold, int nContr, int bFeeder);
+        public virtual extern event ITwainEvents_ST_TwainDibReceivedEventHandler ST_TwainDibReceived;
     }
 }

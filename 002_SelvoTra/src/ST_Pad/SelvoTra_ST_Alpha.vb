@@ -455,6 +455,7 @@ Friend Class SelvoTra_ST_Alpha
         End Get
         Set(value As String)
             m_window_title = value
+            m_monitor.set_title(value)
         End Set
     End Property
 

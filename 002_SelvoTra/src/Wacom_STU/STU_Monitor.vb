@@ -336,6 +336,17 @@ Namespace Wacom_STU
 
     Private Sub signature_to_tab()
 
+        ' The strokes so far are drawn on a copy of the prompt background, so the prompt stays.
+        Dim bmp As Bitmap = CType(m_initial_tab_bk.Clone(), Bitmap)
+        Try
+            Dim gfx As Graphics = Graphics.FromImage(bmp)
+            draw_signature(gfx, m_pen, convert4lcd())
+            gfx.Dispose()
+            bitmap_to_tab(bmp)
+        Finally
+            bmp.Dispose()
+        End Try
+
     End Sub
 
     Private Sub signature_to_screen()
@@ -347,7 +358,7 @@ Namespace Wacom_STU
 
     End Sub
 
-    Private Sub on_pen(ByVal data As IPenData)
+    Private Sub on_pen(ByVal data As IPenData) Handles m_tab.onPenData
 
         ' Samples count only while inking mode is on, that is between start_signing and
         ' stop_signing. A nonzero sw is treated as pen contact.
@@ -541,8 +552,8 @@ Namespace Wacom_STU
     End Function
 
     ''' <summary>
-    ''' Crops to the bounding box of the points plus a 25 pixel margin, clamped to the bitmap. An
-    ''' empty list returns a full copy.
+    ''' Crops to the bounding box of the points, the (-1,-1) pen-up markers skipped, plus a 25 pixel
+    ''' margin, clamped to the bitmap. An empty list returns a full copy.
     ''' </summary>
     Private Function crop_signature(ByVal bmp As Bitmap, ByVal sig As List(Of Point)) As Bitmap
         ' trim the image
@@ -557,7 +568,7 @@ Namespace Wacom_STU
             Return CType(bmp.Clone(), Bitmap)
         End If
         For Each p As Point In sig
-
+            If (p.X = -1) Then Continue For
             If (p.X < lmin) Then lmin = p.X
             If (p.X > lmax) Then lmax = p.X
             If (p.Y < tmin) Then tmin = p.Y

@@ -15,6 +15,17 @@ Friend Class Signature_SDK_Window
         AxSigCtl1.ShowWhen = Florentis.ShowText.ShowTextNone
     End Sub
 
+    ''' <summary>
+    ''' Captures a signature through AxSigCtl1 with the prompt shown to the signer and keeps it as
+    ''' signature. An error that the control reports is raised as Signature_SDK_Error_Exception.
+    ''' </summary>
+    Public Sub sign()
+        m_signature = AxSigCtl1.Capture(m_prompt)
+        If Not String.IsNullOrEmpty(AxSigCtl1.ErrorMessage) Then
+            Throw New Signature_SDK_Error_Exception(AxSigCtl1.ErrorMessage)
+        End If
+    End Sub
+
     Public ReadOnly Property signature As Bitmap
         Get
             Return m_signature
