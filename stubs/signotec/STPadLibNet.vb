@@ -341,23 +341,11 @@ Public Class STPadLib
     End Function
 
     ' ---- PDF ----
-    ' Reads the page sizes (/MediaBox of each /Type /Page, else the inherited one) from
-    ' a plain PDF.
+    ' Takes the page sizes from the file.
     Public Sub PDFLoad(file As String, password As String)
-        Dim content As String = IO.File.ReadAllText(file, System.Text.Encoding.GetEncoding(28591))
-        If Not content.StartsWith("%PDF") Then Throw New IO.IOException("Keine PDF-Datei: " & file)
-        Dim box As String = "/MediaBox\s*\[\s*([-\d.]+)\s+([-\d.]+)\s+([-\d.]+)\s+([-\d.]+)\s*\]"
-        Dim inherited As Match = Regex.Match(content, box)
-        m_pdfPages.Clear()
-        For Each obj As Match In Regex.Matches(content, "\d+\s+\d+\s+obj(.*?)endobj", RegexOptions.Singleline)
-            If Not Regex.IsMatch(obj.Value, "/Type\s*/Page(?![a-zA-Z])") Then Continue For
-            Dim m As Match = Regex.Match(obj.Value, box)
-            If Not m.Success Then m = inherited
-            If Not m.Success Then Throw New IO.IOException("Keine /MediaBox in " & file)
-            Dim v As Single() = Enumerable.Range(1, 4).Select(Function(i) Single.Parse(m.Groups(i).Value, Globalization.CultureInfo.InvariantCulture)).ToArray()
-            m_pdfPages.Add(New SizeF(Math.Abs(v(2) - v(0)), Math.Abs(v(3) - v(1))))
-        Next
-        If m_pdfPages.Count = 0 Then Throw New IO.IOException("Keine Seite in " & file)
+        Using doc As UglyToad.PdfPig.PdfDocument = UglyToad.PdfPig.PdfDocument.Open(file)
+            m_pdfPages = doc.GetPages().Select(Function(pg) New SizeF(CSng(pg.Width), CSng(pg.Height))).ToList()
+        End Using
         m_pdfFile = file
     End Sub
 

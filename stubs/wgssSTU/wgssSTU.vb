@@ -15,10 +15,7 @@ Namespace Global.wgssSTU
     Public Interface IInformation
     End Interface
 
-    ''' <summary>
-    ''' One stand-in pad: tablet extent, screen size and the picture on its screen. One Tablet at a
-    ''' time can be connected to it.
-    ''' </summary>
+    ''' <summary>A stand-in pad: tablet extent, screen size, the picture on its screen.</summary>
     Public Class Pad
         Implements IUsbDevice, IInformation, ICapability
 
@@ -44,10 +41,7 @@ Namespace Global.wgssSTU
             End Using
         End Sub
 
-        ''' <summary>
-        ''' A pen sample as the signer's pen gives it (sw 0: pen lifted); it reaches the Tablet
-        ''' connected to this pad, if any.
-        ''' </summary>
+        ''' <summary>A pen sample (sw 0: pen lifted), handed to the Tablet connected, if any.</summary>
         Public Sub pen(ByVal sw As Byte, ByVal x As UShort, ByVal y As UShort)
             If m_owner IsNot Nothing Then m_owner.raisePen(New PenData(sw, x, y))
         End Sub
@@ -146,10 +140,7 @@ Namespace Global.wgssSTU
             Return m_pad
         End Function
 
-        ''' <summary>
-        ''' A pad not attached, or already connected to a Tablet, gives a nonzero code. The pad
-        ''' takes one connection at a time, exclusive or not.
-        ''' </summary>
+        ''' <summary>A pad takes one connection at a time, exclusive or not.</summary>
         Public Function usbConnect(ByVal dev As IUsbDevice, ByVal exclusive As Boolean) As IErrorCode
             Dim p As Pad = TryCast(dev, Pad)
             If m_pad IsNot Nothing Then Return New ErrorCode(2, "Tablet schon verbunden")

@@ -52,7 +52,7 @@ Public Class ST_Alpha_Tests
         Dim file As String = temp_file(".pdf")
         IO.File.WriteAllText(file, "%PDF-1.4" & vbLf & "1 0 obj <</Type /Catalog /Pages 2 0 R>> endobj" & vbLf &
             "2 0 obj <</Type /Pages /Kids [3 0 R] /Count 1 /MediaBox [0 0 595 " & height & "]>> endobj" & vbLf &
-            "3 0 obj <</Type /Page /Parent 2 0 R>> endobj" & vbLf & "trailer <</Root 1 0 R>>" & vbLf & "%%EOF")
+            "3 0 obj <</Type /Page /Parent 2 0 R>> endobj" & vbLf & "trailer <</Size 4 /Root 1 0 R>>" & vbLf & "%%EOF")
         Return file
     End Function
 

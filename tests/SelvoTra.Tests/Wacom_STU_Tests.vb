@@ -1,5 +1,3 @@
-Imports System.Reflection
-Imports SelvoTra.SelvoTra_Impl
 Imports SelvoTra.SelvoTra_Interfaces
 Imports SelvoTra.Wacom_STU
 Imports wgssSTU
@@ -8,18 +6,13 @@ Imports wgssSTU
 ' screen. Tests begin behind the licence check of show: they call the monitor's start_signing.
 <TestFixture, Apartment(Threading.ApartmentState.STA)>
 Public Class Wacom_STU_Tests
-    Private Const NP As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
-    Private m_dir As String
     Private m_ini As String
+    Private m_file As String
     Private m_sig As ITCSign
 
     <SetUp> Public Sub SetUp()
-        m_dir = Path.Combine(Path.GetTempPath(), "stu_" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(m_dir)
-        m_ini = Path.Combine(m_dir, "selvotra.ini")
-        File.WriteAllText(m_ini, "[COMMON]" & vbCrLf & "WORKSTATION_ID_ENV=SELVOTRA_TEST_STATION" & vbCrLf &
-                          "[SPECIAL DEVICES]" & vbCrLf & "STU_TEST=wacom_stu530" & vbCrLf)
-        Environment.SetEnvironmentVariable("SELVOTRA_TEST_STATION", "STU_TEST")
+        m_ini = make_ini("wacom_stu530")
+        m_file = temp_file(".png")
         Pad.attached.Clear()
     End Sub
 
@@ -27,15 +20,16 @@ Public Class Wacom_STU_Tests
         If m_sig IsNot Nothing Then CType(m_sig, IDisposable).Dispose()
         m_sig = Nothing
         Pad.attached.Clear()
-        Directory.Delete(m_dir, True)
+        File.Delete(m_ini)
+        File.Delete(m_file)
     End Sub
 
     ' Loads the pad module with one pad attached and starts signing as show does after the licence line.
     Private Function start(ByRef mon As STU_Monitor) As Pad
         Dim p As New Pad(9600, 7200, 640, 480)
         Pad.attached.Add(p)
-        m_sig = New SignFactory().loadSignatureModule(m_ini)
-        mon = CType(m_sig.GetType().GetField("m_mon", NP).GetValue(m_sig), STU_Monitor)
+        m_sig = CType(load_pad(m_ini), ITCSign)
+        mon = CType(field(m_sig, "m_mon"), STU_Monitor)
         mon.start_signing()
         Return p
     End Function
@@ -48,7 +42,7 @@ Public Class Wacom_STU_Tests
     End Sub
 
     Private Shared Function points(ByVal mon As STU_Monitor) As List(Of Point)
-        Return CType(GetType(STU_Monitor).GetField("m_signature", NP).GetValue(mon), List(Of Point))
+        Return CType(field(mon, "m_signature"), List(Of Point))
     End Function
 
     Private Shared Function dark(ByVal bmp As Bitmap, ByVal x As Integer, ByVal y As Integer) As Boolean
@@ -64,7 +58,7 @@ Public Class Wacom_STU_Tests
         Assert.That(dark(p.screen, 133, 100), [Is].True)
         Assert.That(dark(p.screen, 300, 300), [Is].False)
 
-        m_sig.filePath = Path.Combine(m_dir, "sig.png")
+        m_sig.filePath = m_file
         m_sig.saveSignature()
         Using img As New Bitmap(m_sig.filePath)
             Assert.That(img.Size, [Is].EqualTo(New Size(200, 100)))
@@ -101,7 +95,7 @@ Public Class Wacom_STU_Tests
     End Sub
 
     <Test> Public Sub NoPad_IsAnError()
-        Dim ex As Exception = Assert.Catch(Sub() m_sig = New SignFactory().loadSignatureModule(m_ini))
+        Dim ex As Exception = Assert.Catch(Sub() m_sig = CType(load_pad(m_ini), ITCSign))
         Assert.That(ex, [Is].TypeOf(Of STU_Exception))
         Assert.That(ex.Message, [Is].EqualTo("Keiner Wacom STU Tablet!"))
     End Sub
