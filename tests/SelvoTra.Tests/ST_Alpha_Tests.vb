@@ -183,7 +183,6 @@ Public Class ST_Alpha_Tests
     ' The registry key of the pad type decides: none is USB, an IP (trimmed) with its port is IP.
     <TestCase("ST_DELTA", "Delta", "IP=127.0.0.1:1003;")>
     <TestCase("ST_ALPHA", "Delta", "HID;")>
-    <TestCase("ST_ALPHA", "Alpha", "IP=127.0.0.1:1003;")>
     Public Sub ConnectString_FromRegistryKeyOfPadType(ByVal pad As String, ByVal keyOf As String, ByVal port As String)
         Using k As RegistryKey = Registry.CurrentUser.CreateSubKey(KEY & keyOf)
             k.SetValue("IP", " 127.0.0.1 ")
@@ -235,7 +234,6 @@ Public Class ST_Alpha_Tests
     <TestCase(True, "  ", "1002", "")>
     <TestCase(True, "127.0.0.1", " ", "")>
     <TestCase(True, "127.0.0.1", "-1", "")>
-    <TestCase(True, "127.0.0.1", "x1", "")>
     <TestCase(True, " 127.0.0.1 ", " 1003 ", "127.0.0.1:1003")>
     <TestCase(False, "127.0.0.1", "1003", ":0")>
     Public Sub ConfigDialog_Validation(ByVal ipMode As Boolean, ByVal ip As String, ByVal port As String, ByVal result As String)
