@@ -35,7 +35,7 @@ Friend Class Form2
         Invalidate()
     End Sub
 
-    Public Property width As Integer Implements ISelvoTra_Form.width
+    Public Shadows Property width As Integer Implements ISelvoTra_Form.width
         Get
             Return ClientSize.Width
         End Get
@@ -44,7 +44,7 @@ Friend Class Form2
         End Set
     End Property
 
-    Public Property height As Integer Implements ISelvoTra_Form.height
+    Public Shadows Property height As Integer Implements ISelvoTra_Form.height
         Get
             Return ClientSize.Height
         End Get

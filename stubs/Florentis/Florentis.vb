@@ -31,7 +31,7 @@ Namespace Global.Florentis
         ''' <summary>
         ''' Captures a signature with the prompt shown to the signer; Nothing when none was captured.
         ''' </summary>
-        Public Function Capture(ByVal prompt As String) As Bitmap
+        Public Function CaptureSignature(ByVal prompt As String) As Bitmap
             _ErrorMessage = "Signature SDK: Lizenz ungültig, keine Erfassung möglich"
             Return Nothing
         End Function

@@ -20,7 +20,7 @@ Friend Class Signature_SDK_Window
     ''' signature. An error that the control reports is raised as Signature_SDK_Error_Exception.
     ''' </summary>
     Public Sub sign()
-        m_signature = AxSigCtl1.Capture(m_prompt)
+        m_signature = AxSigCtl1.CaptureSignature(m_prompt)
         If Not String.IsNullOrEmpty(AxSigCtl1.ErrorMessage) Then
             Throw New Signature_SDK_Error_Exception(AxSigCtl1.ErrorMessage)
         End If
