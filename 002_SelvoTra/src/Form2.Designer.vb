@@ -27,6 +27,7 @@ Partial Class Form2
         Me.ClientSize = New System.Drawing.Size(400, 150)
         Me.DoubleBuffered = True
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow
+        Me.Location = New System.Drawing.Point(0, 250)
         Me.MaximizeBox = False
         Me.MinimizeBox = False
         Me.Name = "Form2"

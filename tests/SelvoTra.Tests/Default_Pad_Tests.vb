@@ -28,7 +28,9 @@ Public Class Default_Pad_Tests
 
     <Test> Public Sub strokes_are_mirrored_and_saved_at_the_signature_size()
         Dim file As String = temp_file(".png")
+        Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\Belbenor\selvotra", False)
         Dim sig As Object = start(make_ini("WACOM_STU540"), file)
+        Assert.That(CType(field(sig, "m_form"), Form).Bounds.IntersectsWith(CType(field(sig, "m_monitor"), Form).Bounds), [Is].False)
         sig.signatureWidth = 300
         sig.signatureHeight = 100
         Dim form As Form = field(sig, "m_form")

@@ -207,7 +207,8 @@ Public Class ST_Alpha_Tests
         Assert.Throws(Of ArgumentException)(Sub() sig.backgroudHeightMM = -1)
         Assert.Throws(Of ArgumentException)(Sub() sig.backgroudFilePageToUse = -1)
         Assert.Throws(Of ArgumentException)(Sub() sig.fileType = CType(35, SelvoTra.SelvoTra_Interfaces.BK_FILE_TYPES))
-        Assert.Throws(Of FileNotFoundException)(Sub() sig.file = temp_file(".pdf"))
+        Dim missing As String = temp_file(".pdf")
+        Assert.That(Assert.Throws(Of FileNotFoundException)(Sub() sig.backgroud.file = missing).Message, Does.Contain(missing))
         Assert.Throws(Of InvalidOperationException)(Sub() sig.scrollEnabled = True)
         sig.scrollEnabled = False
         sig.Dispose()

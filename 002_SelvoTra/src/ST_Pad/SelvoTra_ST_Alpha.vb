@@ -533,7 +533,7 @@ Friend Class SelvoTra_ST_Alpha
             If String.IsNullOrWhiteSpace(value) Then Throw New ArgumentException
 
             ' The file must already exist when it is assigned.
-            If Not IO.File.Exists(value) Then Throw New FileNotFoundException(file)
+            If Not IO.File.Exists(value) Then Throw New FileNotFoundException(value)
 
             m_bk_file = value
         End Set
