@@ -163,6 +163,7 @@ Public Class ST_Alpha_Tests
     <TestCase("ST_DELTA", "31,22", 1, "ST_DELTA")>
     <TestCase("ST_ALPHA", "21,99,33", 2, "ST_ALPHA")>
     <TestCase("ST_DELTA", "32,99", 0, "ST_ALPHA")>
+    <TestCase("ST_DELTA", "99,32", 1, "ST_ALPHA")>
     <TestCase("ST_ALPHA", "99", 0, "ST_ALPHA")>
     <TestCase("ST_DELTA", "99,11", -1, "")>
     Public Sub DeviceIndex_ByTypeCode(ByVal want As String, ByVal types As String, ByVal index As Integer, ByVal got As String)

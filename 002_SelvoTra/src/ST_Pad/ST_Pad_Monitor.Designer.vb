@@ -10,7 +10,7 @@ Partial Class ST_Pad_Monitor
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If
-            If m_pad_ctl IsNot Nothing Then
+            If disposing AndAlso m_pad_ctl IsNot Nothing Then
                 m_pad_ctl.Dispose()
             End If
         Finally

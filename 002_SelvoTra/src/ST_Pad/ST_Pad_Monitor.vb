@@ -60,11 +60,13 @@ Friend Class ST_Pad_Monitor
     End Sub
 
     ''' <summary>
-    ''' Closing is always cancelled, so the window survives and is reused; hide_form hides it
-    ''' instead.
+    ''' Closing by the user is cancelled, so the window survives and is reused; hide_form hides it
+    ''' instead. Application exit and shutdown still close it.
     ''' </summary>
     Private Sub ST_Pad_Monitor_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        e.Cancel = True
+        If e.CloseReason = CloseReason.UserClosing Then
+            e.Cancel = True
+        End If
     End Sub
     ''' <summary>
     ''' Dispose then skips its explicit m_pad_ctl.Dispose call.

@@ -77,13 +77,14 @@ Friend Class SelvoTra_ST_Alpha
     Private m_okId As Integer = -1
 
     ''' <summary>
-    ''' With exactly one device, index 0 is kept without checking its type. Otherwise the first
+    ''' With exactly one device, index 0 is taken without checking its type. Otherwise the first
     ''' device of the requested type wins; if none matches but the other supported type is present,
-    ''' m_padType is switched to that type.
+    ''' m_padType and the index are switched to that device.
     ''' </summary>
     Private Sub getDeviceIndex()
 
         Dim iCount As Integer = m_pad.DeviceGetCount()
+        m_device_index = 0
 
         If iCount = 1 Then
             Exit Sub
@@ -107,6 +108,7 @@ Friend Class SelvoTra_ST_Alpha
                     Else
                         optionalFound = True
                         optionalFoundType = ST_PAD_TYPE.ST_DELTA
+                        m_device_index = i
                     End If
                 Case 31, 32, 33   ' 21 = Delta Vi , 31 = Alpha Series
                     If (Me.m_padType = ST_PAD_TYPE.ST_ALPHA) Then
@@ -115,6 +117,7 @@ Friend Class SelvoTra_ST_Alpha
                     Else
                         optionalFound = True
                         optionalFoundType = ST_PAD_TYPE.ST_ALPHA
+                        m_device_index = i
                     End If
             End Select
 
@@ -266,9 +269,10 @@ Friend Class SelvoTra_ST_Alpha
 
             ' Renders at 600 dpi and three times the requested size, forced to exactly that size;
             ' with the defaults 100 x 200 the bitmap is 300 x 600.
-            Dim sigImage As Bitmap = m_pad.SignatureSaveAsStreamEx(600, 3 * m_cx, 3 * m_cy, m_pen_width, Color.FromArgb(0, 0, 0), SignatureImageFlag.STSIG_IMAGEFLAG_ENFORCE_SIZE)
+            Using sigImage As Bitmap = m_pad.SignatureSaveAsStreamEx(600, 3 * m_cx, 3 * m_cy, m_pen_width, Color.FromArgb(0, 0, 0), SignatureImageFlag.STSIG_IMAGEFLAG_ENFORCE_SIZE)
 
-            m_formatter.save(sigImage, m_file, Me.m_doc_name, Me.m_cx, Me.m_cy, Me.horizontalSignatureAlign, Me.verticalSignatureAlign)
+                m_formatter.save(sigImage, m_file, Me.m_doc_name, Me.m_cx, Me.m_cy, Me.horizontalSignatureAlign, Me.verticalSignatureAlign)
+            End Using
 
         Finally
             ' Monitor and device are closed even if confirming or saving fails.
@@ -290,9 +294,10 @@ Friend Class SelvoTra_ST_Alpha
         m_pad.DisplaySetOverlayRect(0, m_pad.DisplayHeight - Me.TOOLBAR_HEIGHT, m_pad.DisplayWidth, Me.TOOLBAR_HEIGHT)
         m_pad.DisplaySetTarget(signotec.STPadLibNet.DisplayTarget.OverlayBuffer)
         Using bmp As Bitmap = New Bitmap(m_pad.DisplayWidth, Me.TOOLBAR_HEIGHT)
-            Dim gr As Graphics = Graphics.FromImage(bmp)
-            gr.FillRectangle(New SolidBrush(Color.White), 0, 0, bmp.Width, bmp.Height)
-            gr.DrawRectangle(New Pen(Color.FromArgb(255, 200, 200), 3), 0, 0, bmp.Width, bmp.Height)
+            Using gr As Graphics = Graphics.FromImage(bmp), border As New Pen(Color.FromArgb(255, 200, 200), 3)
+                gr.FillRectangle(Brushes.White, 0, 0, bmp.Width, bmp.Height)
+                gr.DrawRectangle(border, 0, 0, bmp.Width, bmp.Height)
+            End Using
 
             m_pad.DisplaySetImage(0, m_pad.DisplayHeight - Me.TOOLBAR_HEIGHT, bmp)
         End Using
@@ -311,7 +316,9 @@ Friend Class SelvoTra_ST_Alpha
         Dim toolbarFont As New Font("Arial", 30, FontStyle.Bold)
         m_pad.DisplaySetFont(toolbarFont)
         m_pad.DisplaySetFontColor(Color.Blue)
-        m_pad.DisplaySetTextInRect(x, y, m_pad.DisplayWidth - x, green.Height + 14, signotec.STPadLibNet.TextAlignment.Left, Me.SCROLL_GUIDE)
+        ' The text box runs from the top of the button to the bottom of the display.
+        m_pad.DisplaySetTextInRect(x, y, m_pad.DisplayWidth - x, green.Height + 7, signotec.STPadLibNet.TextAlignment.Left, Me.SCROLL_GUIDE)
+        green.Dispose()
     End Sub
 
     ''' <summary>
@@ -806,21 +813,21 @@ Friend Class SelvoTra_ST_Alpha
             End With
 
             'Read xsd, xml + verify theme
-            Dim xsdReader As New XmlTextReader(xsdFilePath)
-            ' DTDs are prohibited and the XML is validated against the downloaded schema before
-            ' any attribute is read.
-            xsdReader.DtdProcessing = DtdProcessing.Prohibit
-            Dim xsd As XmlSchema = XmlSchema.Read(xsdReader, Nothing)
-            xsdReader.Close()
+            Dim xsd As XmlSchema
+            Using xsdReader As New XmlTextReader(xsdFilePath)
+                ' DTDs are prohibited and the XML is validated against the downloaded schema before
+                ' any attribute is read.
+                xsdReader.DtdProcessing = DtdProcessing.Prohibit
+                xsd = XmlSchema.Read(xsdReader, Nothing)
+            End Using
             Dim xmlSettings As XmlReaderSettings = New XmlReaderSettings()
             xmlSettings.DtdProcessing = DtdProcessing.Prohibit
             xmlSettings.Schemas.Add(xsd)
             xmlSettings.ValidationType = ValidationType.Schema
-            Dim reader As XmlReader = XmlReader.Create(xmlFilePath, xmlSettings)
-
             Dim xmlDoc As XmlDocument = New XmlDocument()
-            xmlDoc.Load(reader)
-            reader.Close()
+            Using reader As XmlReader = XmlReader.Create(xmlFilePath, xmlSettings)
+                xmlDoc.Load(reader)
+            End Using
 
             'Read ip
             Dim cName As String = get_client_name()

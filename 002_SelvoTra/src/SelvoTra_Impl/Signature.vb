@@ -54,6 +54,7 @@ Friend Class Signature
             hide_form()
         End If
         m_form.Dispose()
+        m_monitor.Dispose()
     End Sub
 
     Private Sub removeTheFile()
@@ -97,7 +98,9 @@ Friend Class Signature
         Try
             ' The preview uses the monitor's background colour. Any failure yields Nothing instead
             ' of an exception.
-            Return CType(m_form, ISelvoTra_Form).get_sig_image(New SolidBrush(m_monitor.BackColor))
+            Using bkBrush As New SolidBrush(m_monitor.BackColor)
+                Return CType(m_form, ISelvoTra_Form).get_sig_image(bkBrush)
+            End Using
         Catch
         End Try
         Return Nothing
@@ -107,11 +110,12 @@ Friend Class Signature
         With CType(m_form, ISelvoTra_Form)
             ' The image is read before the form is hidden. The saved file is rendered on white,
             ' unlike the preview.
-            Dim image As Bitmap = .get_sig_image(Brushes.White)
-            hide_form()
-            ' m_cx and m_cy give the target size, and the current alignments place the signature
-            ' within it.
-            m_formatter.save(image, m_file, m_doc_name, m_cx, m_cy, horizontalSignatureAlign, verticalSignatureAlign)
+            Using image As Bitmap = .get_sig_image(Brushes.White)
+                hide_form()
+                ' m_cx and m_cy give the target size, and the current alignments place the signature
+                ' within it.
+                m_formatter.save(image, m_file, m_doc_name, m_cx, m_cy, horizontalSignatureAlign, verticalSignatureAlign)
+            End Using
         End With
     End Sub
 

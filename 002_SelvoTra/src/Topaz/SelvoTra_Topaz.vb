@@ -70,14 +70,15 @@ Friend Class SelvoTra_Topaz
         If Not File.Exists(m_tmp_file) Then
             Throw New Exception("Die Unterschrift-Datei ist nich vorhanden")
         End If
-        ' A Bitmap loaded from a file keeps it locked, so this delete may fail, and the failure is
-        ' ignored.
-        Dim image As New Bitmap(m_tmp_file)
+        ' A Bitmap loaded from a file keeps it locked, so the file is deleted once the Bitmap is
+        ' disposed; a failed delete is ignored.
+        Using image As New Bitmap(m_tmp_file)
+            m_formatter.save(image, m_file, m_doc_name, m_cx, m_cy, horizontalSignatureAlign, verticalSignatureAlign)
+        End Using
         Try
             File.Delete(m_tmp_file)
         Catch
         End Try
-        m_formatter.save(image, m_file, m_doc_name, m_cx, m_cy, horizontalSignatureAlign, verticalSignatureAlign)
     End Sub
 
     Public Function show() As Boolean Implements ITCSign.show

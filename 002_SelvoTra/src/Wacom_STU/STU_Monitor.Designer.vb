@@ -11,14 +11,14 @@ Partial Class STU_Monitor
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         Try
 
-            If disposing Then
+            If disposing AndAlso Not IsDisposed Then
                 If Not (components Is Nothing) Then
                     components.Dispose()
                 End If
+                m_tab.setClearScreen()
+                m_tab.disconnect()
+                m_pen.Dispose()
             End If
-            m_tab.setClearScreen()
-            m_tab.disconnect()
-            m_pen.Dispose()
         Finally
             MyBase.Dispose(disposing)
         End Try

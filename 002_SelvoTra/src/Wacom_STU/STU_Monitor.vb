@@ -355,6 +355,7 @@ Namespace Wacom_STU
         ' reset clears it.
         Dim gfx As Graphics = Me.CreateGraphics()
         draw_signature(gfx, m_pen, convert_points())
+        gfx.Dispose()
 
     End Sub
 
@@ -423,12 +424,15 @@ Namespace Wacom_STU
 
             font = New Font(FontFamily.GenericSansSerif, 68, FontStyle.Bold, GraphicsUnit.Pixel)
             gr.DrawString(prompt, font, Brushes.Black, New Point(90, 45))
+            gr.Dispose()
 
             bitmap_to_tab(bmp)
+            bmp.Dispose()
         Catch
             ' Swallow the error.
 
         Finally
+            If font IsNot Nothing Then font.Dispose()
             '  disconnect the USB device from the STU driver.
             m_tab.disconnect()
         End Try
@@ -447,7 +451,9 @@ Namespace Wacom_STU
             Dim bmp As New Bitmap(CType(m_tab_caps.screenWidth, Integer), CType(m_tab_caps.screenHeight, Integer), Imaging.PixelFormat.Format32bppArgb)
             Dim gr As Graphics = Graphics.FromImage(bmp)
             gr.Clear(Color.Black)
+            gr.Dispose()
             bitmap_to_tab(bmp)
+            bmp.Dispose()
         Catch
             ' Swallow the error.
         Finally
@@ -661,15 +667,19 @@ Namespace Wacom_STU
     End Function
 
     Private Sub STU_Monitor_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
-        m_tab.setInkingMode(0)
+        ' After stop_signing the pad is disconnected, and the inking mode can only be set on a
+        ' connected pad.
+        If (m_tab.isConnected()) Then m_tab.setInkingMode(0)
         m_tab.setClearScreen()
         m_tab.disconnect()
     End Sub
 
     Private Sub STU_Monitor_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-        ' Every close request is cancelled, so the window is only hidden and later shown again;
-        ' Dispose releases it.
-        e.Cancel = True
+        ' A close by the user is cancelled, so the window is only hidden and later shown again;
+        ' Dispose releases it. Application exit and shutdown still close it.
+        If e.CloseReason = CloseReason.UserClosing Then
+            e.Cancel = True
+        End If
     End Sub
 End Class
 End Namespace

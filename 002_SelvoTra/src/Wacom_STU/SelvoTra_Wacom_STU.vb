@@ -66,12 +66,13 @@ Friend Class SelvoTra_Wacom_STU
 
 
                 Case Is > 1                       ' list.Count > 1
-                    Dim fm As New SelectWacomDevice(list)
-                    ' Any result other than OK, including a closed dialog, aborts construction.
-                    If (fm.ShowDialog() <> System.Windows.Forms.DialogResult.OK) Then
-                        Throw New STU_Exception("Keines Wacom STU Tablet wurde ausgewählt!")
-                    End If
-                    m_mon = New STU_Monitor(list(fm.selectedDevice))
+                    Using fm As New SelectWacomDevice(list)
+                        ' Any result other than OK, including a closed dialog, aborts construction.
+                        If (fm.ShowDialog() <> System.Windows.Forms.DialogResult.OK) Then
+                            Throw New STU_Exception("Keines Wacom STU Tablet wurde ausgewählt!")
+                        End If
+                        m_mon = New STU_Monitor(list(fm.selectedDevice))
+                    End Using
                     Exit Select
 
                 Case Else
@@ -149,10 +150,11 @@ Friend Class SelvoTra_Wacom_STU
         Try
             ' Stopping first means no further samples are added while the bitmap is built.
             m_mon.stop_signing()
-            Dim bmp As Bitmap = CType(m_mon.get_signature_bitmap(600), Bitmap)
-            ' The 600 dpi cropped image is passed on together with the target size and alignment.
-            m_formatter.save(bmp, m_file, m_doc_name, m_cx, m_cy _
-                , horizontalSignatureAlign, verticalSignatureAlign)
+            Using bmp As Bitmap = CType(m_mon.get_signature_bitmap(600), Bitmap)
+                ' The 600 dpi cropped image is passed on together with the target size and alignment.
+                m_formatter.save(bmp, m_file, m_doc_name, m_cx, m_cy _
+                    , horizontalSignatureAlign, verticalSignatureAlign)
+            End Using
 
 
         Catch e As Exception
