@@ -640,6 +640,7 @@ Friend Class SelvoTra_ST_Alpha
             'And saving them
             write_ip_cfg(cfg_dlg.ip, cfg_dlg.port)
         End If
+        cfg_dlg.Dispose()
 
 
     End Sub
