@@ -1,4 +1,4 @@
-' Stand-in for the SIGNCAP COM server with its Topaz pad, taking the place of the 001 interop where
+' Stand-in for the SIGNCAP COM server with its Topaz pad, taking the place of src/SIGNCAPLib where
 ' there is no COM. The pad is not rebuilt: the signer's pen strokes are handed in through PenInput,
 ' as the pad's pen would give them, and Capture takes them.
 Imports System.Runtime.InteropServices
