@@ -5,7 +5,7 @@ using System.Runtime.InteropServices;
 namespace SIGNCAPLib
 {
 	/// <summary>
-	/// Interfaces that the classes of Interop.SIGNCAPLib.cs, Interop.SIGNCAPLib.2.cs and
+	/// Interfaces that the classes of Interop.SIGNCAPLib.cs, Interop.SIGNCAPLib.PadWacomLCDClass.cs and
 	/// Interop.TWAINU.cs implement. Each IPad* interface has the members and DispIds of its class;
 	/// their GUIDs were made up here, as the code names none. Each coclass interface (PadTopaz, ...)
 	/// has the GUID of its interface and names its class, so `new PadTopaz()` creates PadTopazClass.

@@ -1,25 +1,44 @@
 Imports System.Runtime.InteropServices
 
 Namespace SelvoTra_Interfaces
-    ''' <summary>
-    ''' Values are fixed at 33 and 34 for COM callers, so renumbering breaks existing clients.
-    ''' </summary>
-    <ComVisible(True)>
-    <Guid("0863D662-EA8B-4FE3-83D0-F315A9215292")>
-    Public Enum BK_FILE_TYPES
-        PDF = 33
-        IMAGE = 34
-    End Enum
+	''' <summary>
+	''' Published GUID with DispIds 1 to 9; add new members in a separate interface rather than
+	''' editing this one.
+	''' </summary>
+	<Guid("BA1A7A35-7C7A-456a-843D-56BA056F429D"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), ComVisible(True)>
+	Public Interface ITCSign
+		<DispId(1)>
+		Property documentName() As String
 
-    ''' <summary>
-    ''' Left, Center and Right are 0, 1 and 2 for COM callers, so the order must stay.
-    ''' </summary>
-    <ComVisible(True)>
-    <Guid("7E0EBDCB-897D-4B9C-AD47-B343ACDDDEC5")>
-    Public Enum HorizontalSignatureAlign
-        Left
-        Center
-        Right
-    End Enum
+		<DispId(2)>
+		Property filePath() As String
 
+		''' <summary>
+		''' Hauteur en pixel
+		''' </summary>
+		<DispId(3)>
+		Property signatureHeight() As Integer
+
+		''' <summary>
+		''' Larguer en pixel
+		''' </summary>
+		<DispId(4)>
+		Property signatureWidth() As Integer
+
+		<DispId(5)>
+		Property windowTitle() As String
+
+
+		<DispId(6)>
+		Function show() As Boolean
+
+		<DispId(7)>
+		Sub saveSignature()
+
+		<DispId(8)>
+		Sub cancel()
+
+		<DispId(9)>
+		Sub newSignature()
+	End Interface
 End Namespace
