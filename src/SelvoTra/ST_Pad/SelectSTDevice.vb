@@ -35,7 +35,7 @@ Friend Class SelectSTDevice
         End Get
     End Property
 
-    Private Sub SelectWacomDevice_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub SelectSTDevice_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
     End Sub
 

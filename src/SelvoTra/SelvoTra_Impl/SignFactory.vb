@@ -120,8 +120,8 @@ Public Class SignFactory
             ' CodeBase is a URI. The path is unescaped so that names with %20 and similar resolve
             ' to the real file.
             Dim currentAssembly As String = System.Reflection.Assembly.GetExecutingAssembly.CodeBase
-            Dim currentAssemblyDirectoryName As New UriBuilder(currentAssembly)
-            Dim FVI As System.Diagnostics.FileVersionInfo = System.Diagnostics.FileVersionInfo.GetVersionInfo(Uri.UnescapeDataString(currentAssemblyDirectoryName.Path))
+            Dim currentAssemblyUri As New UriBuilder(currentAssembly)
+            Dim FVI As System.Diagnostics.FileVersionInfo = System.Diagnostics.FileVersionInfo.GetVersionInfo(Uri.UnescapeDataString(currentAssemblyUri.Path))
             Return FVI.FileVersion
         End Get
     End Property

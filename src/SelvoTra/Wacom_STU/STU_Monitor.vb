@@ -33,22 +33,22 @@ Namespace Wacom_STU
 
     ' Represents the WG Tablet Framework object.
     ' @field
-    ' @type WacomGSS_21.Tablet
+    ' @type wgssSTU.Tablet
     Private WithEvents m_tab As New Tablet
 
     ' Represents the Protocol Helper object.
     ' @field
-    ' @type WacomGSS_21.ProtocolHelper
+    ' @type wgssSTU.ProtocolHelper
     Dim m_ph As New ProtocolHelper
 
     ' Represents the device capabilities.
     ' @field
-    ' @type WacomGSS_21.Capability
+    ' @type wgssSTU.Capability
     Private m_tab_caps As ICapability
 
     ' Represents the device information.
     ' @field
-    ' @type WacomGSS_21.Information
+    ' @type wgssSTU.Information
     Dim m_tab_info As IInformation
 
     ' Used to control the encoding type.
@@ -482,10 +482,10 @@ Namespace Wacom_STU
             reset()
             m_tab.setInkingMode(1)
 
-            Dim frm As New TC_Form_Profile()
+            Dim profiler As New TC_Form_Profile()
 
             Me.Show()
-            frm.load(Me, True)
+            profiler.load(Me, True)
 
         Catch ex As Exception
             ' On any failure the pad is released before the exception is rethrown.
@@ -504,8 +504,8 @@ Namespace Wacom_STU
                 m_tab.setClearScreen()
             End If
 
-            Dim frm As New TC_Form_Profile()
-            frm.save(Me, True)
+            Dim profiler As New TC_Form_Profile()
+            profiler.save(Me, True)
 
             Me.Hide()
         Finally
@@ -635,7 +635,7 @@ Namespace Wacom_STU
         ' At 600 dpi the canvas covers the whole tablet area. The 9 pixel pen is about 0.38 mm
         ' wide at that resolution.
         Dim szT As Size = calc_bitmap_size(dpi)        'calc the size of the signature pad on the tablet
-        Dim szS As List(Of Point) = convert4size(szT)
+        Dim points As List(Of Point) = convert4size(szT)
 
         Dim pen As Pen = Nothing
         Dim gfx As Graphics = Nothing
@@ -652,9 +652,9 @@ Namespace Wacom_STU
             bmp_untrimmed = New Bitmap(szT.Width, szT.Height, Imaging.PixelFormat.Format32bppArgb)
 
             gfx = Graphics.FromImage(bmp_untrimmed)
-            draw_signature(gfx, pen, szS)
+            draw_signature(gfx, pen, points)
 
-            Return crop_signature(bmp_untrimmed, szS)
+            Return crop_signature(bmp_untrimmed, points)
 
         Finally
             If (gfx IsNot Nothing) Then gfx.Dispose()
