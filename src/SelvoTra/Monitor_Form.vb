@@ -41,12 +41,12 @@ Friend Class Monitor_Form
             ' Centres a smaller bitmap. With a client width of 284 and a bitmap width of 200, X =
             ' 42. A larger bitmap starts at 0 and is clipped.
             If (m_bmp.Width < frmSize.Width) Then
-                pt.X = CDbl((frmSize.Width - m_bmp.Width) / 2)
+                pt.X = (frmSize.Width - m_bmp.Width) / 2
             Else
                 pt.X = 0.0
             End If
             If (m_bmp.Height < frmSize.Height) Then
-                pt.Y = CDbl((frmSize.Height - m_bmp.Height) / 2)
+                pt.Y = (frmSize.Height - m_bmp.Height) / 2
             Else
                 pt.Y = 0.0
             End If

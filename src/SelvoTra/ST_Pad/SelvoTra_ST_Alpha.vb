@@ -807,9 +807,8 @@ Friend Class SelvoTra_ST_Alpha
                 xsdFilePath = Path.Combine(tempDir, XSD_NAME)
                 .download_file("selvotra", XSD_NAME, xsdFilePath)
 
-                Dim xmlName = IP_XML_NAME
-                xmlFilePath = Path.Combine(tempDir, xmlName)
-                .download_file("selvotra", xmlName, xmlFilePath)
+                xmlFilePath = Path.Combine(tempDir, IP_XML_NAME)
+                .download_file("selvotra", IP_XML_NAME, xmlFilePath)
 
             End With
 

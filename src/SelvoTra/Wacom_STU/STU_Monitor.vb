@@ -141,8 +141,8 @@ Namespace Wacom_STU
         Try
 
             If (m_initial_form_bk Is Nothing) Then
-                m_initial_form_bk = New Bitmap(CType(m_tab_caps.screenWidth, Integer) _
-                                                , CType(m_tab_caps.screenHeight, Integer), Imaging.PixelFormat.Format32bppArgb)
+                m_initial_form_bk = New Bitmap(m_tab_caps.screenWidth _
+                                                , m_tab_caps.screenHeight, Imaging.PixelFormat.Format32bppArgb)
             End If
             If (m_initial_tab_bk IsNot Nothing) Then
 
@@ -285,7 +285,7 @@ Namespace Wacom_STU
     End Function
 
     Private Function tab2lcd(ByVal p As Point) As Point
-        Return tab2size(p, New Size(CType(m_tab_caps.screenWidth, Integer), CType(m_tab_caps.screenHeight, Integer)))
+        Return tab2size(p, New Size(m_tab_caps.screenWidth, m_tab_caps.screenHeight))
     End Function
 
     Private Function convert_points() As List(Of Point)
@@ -416,7 +416,7 @@ Namespace Wacom_STU
             '  connect the USB device to the STU driver.
             connect_tab()
 
-            Dim bmp As New Bitmap(CType(m_tab_caps.screenWidth, Integer), CType(m_tab_caps.screenHeight, Integer), Imaging.PixelFormat.Format32bppArgb)
+            Dim bmp As New Bitmap(m_tab_caps.screenWidth, m_tab_caps.screenHeight, Imaging.PixelFormat.Format32bppArgb)
             Dim gr As Graphics = Graphics.FromImage(bmp)
             gr.Clear(Color.White)
 
@@ -448,7 +448,7 @@ Namespace Wacom_STU
             '  connect the USB device to the STU driver.
             connect_tab()
 
-            Dim bmp As New Bitmap(CType(m_tab_caps.screenWidth, Integer), CType(m_tab_caps.screenHeight, Integer), Imaging.PixelFormat.Format32bppArgb)
+            Dim bmp As New Bitmap(m_tab_caps.screenWidth, m_tab_caps.screenHeight, Imaging.PixelFormat.Format32bppArgb)
             Dim gr As Graphics = Graphics.FromImage(bmp)
             gr.Clear(Color.Black)
             gr.Dispose()

@@ -105,7 +105,7 @@ Friend Class SelvoTra_Wacom_STU
     ''' <summary>
     ''' This default document name is passed to the formatter when none is set.
     ''' </summary>
-    Private m_doc_name As String = New String(CType("Unbekannt", Char()))
+    Private m_doc_name As String = "Unbekannt"
 
     Public Property documentName() As String Implements SelvoTra.SelvoTra_Interfaces.ITCSign.documentName
         Get
@@ -119,7 +119,7 @@ Friend Class SelvoTra_Wacom_STU
     '	/// <summary>
     '	/// The file name of the signature file.
     '	///</summary>
-    Private m_file As String = New String(CType("", Char()))
+    Private m_file As String = ""
 
     Public Property filePath() As String Implements SelvoTra.SelvoTra_Interfaces.ITCSign.filePath
         Get
