@@ -2,7 +2,7 @@ Imports Microsoft.Win32
 Imports SelvoTra.ST_Pad
 Imports signotec.STPadLibNet
 
-' Jobs 6, 7, 8: the signotec Alpha and Delta pads on stand-in pads of a 640 x 480 display. Tests of
+' The signotec Alpha and Delta pads on stand-in pads of a 640 x 480 display. Tests of
 ' the capture begin behind the licence check of show: show_behind_licence takes show's steps after it.
 <TestFixture, Apartment(Threading.ApartmentState.STA)>
 Public Class ST_Alpha_Tests
@@ -83,7 +83,7 @@ Public Class ST_Alpha_Tests
         Return seen
     End Function
 
-    ' Job 6: a Delta pad, a page taller than the display, scroll mode, OK hotspot, pen, save.
+    ' A Delta pad, a page taller than the display, scroll mode, OK hotspot, pen, save.
     <Test> Public Sub Capture_ScrollsTallPdf_OkHotspotStartsSigning_SaveWritesFile()
         STPadLib.Devices.Add(New PadDevice("Delta", 21))
         Dim sig As SelvoTra_ST_Alpha = load("st_delta")
@@ -111,7 +111,7 @@ Public Class ST_Alpha_Tests
         Assert.That(pad.PressAt(80, 440), [Is].False, "device closed")
     End Sub
 
-    ' Job 7: configure stores IP and port under the key of the pad type, shows them again; USB deletes it.
+    ' configure stores IP and port under the key of the pad type, shows them again; USB deletes it.
     <Test> Public Sub Configure_StoresIpAndPort_ShowsThemAgain_UsbDeletesKey()
         Dim sig As SelvoTra_ST_Alpha = load("st_delta")
         modal_windows(AddressOf sig.configure, Sub(f)
@@ -135,7 +135,7 @@ Public Class ST_Alpha_Tests
         Assert.That(Registry.CurrentUser.OpenSubKey(KEY & "Delta"), [Is].Null, "USB deletes the key")
     End Sub
 
-    ' Job 8: with GET_IP_CFG_FROM_UPD=1 show connects to the IP that the update server names for
+    ' With GET_IP_CFG_FROM_UPD=1 show connects to the IP that the update server names for
     ' this client.
     <Test> Public Sub UpdateServer_GivesTheConnection()
         Dim folder As String = temp_file("")

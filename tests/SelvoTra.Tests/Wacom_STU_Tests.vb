@@ -2,7 +2,7 @@ Imports SelvoTra.SelvoTra_Interfaces
 Imports SelvoTra.Wacom_STU
 Imports wgssSTU
 
-' Job 9: the Wacom STU-300/430/530 pads, on stand-in pads of a 9600 x 7200 tablet and a 640 x 480
+' The Wacom STU-300/430/530 pads, on stand-in pads of a 9600 x 7200 tablet and a 640 x 480
 ' screen. Tests begin behind the licence check of show: they call the monitor's start_signing.
 <TestFixture, Apartment(Threading.ApartmentState.STA)>
 Public Class Wacom_STU_Tests
