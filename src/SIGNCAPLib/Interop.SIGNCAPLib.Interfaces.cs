@@ -227,7 +227,7 @@ namespace SIGNCAPLib
 	/// .NET view of the ITwainEvents source interface. No ComEventInterface: that would need an
 	/// event provider class, which this library does not have.
 	/// </summary>
-	[ComVisible(false), TypeLibType((short) 16)]
+	[ComVisible(false), TypeLibType(TypeLibTypeFlags.FHidden)]
 	public interface ITwainEvents_Event
 	{
 		event ITwainEvents_ST_TwainDibReceivedEventHandler ST_TwainDibReceived;
@@ -236,7 +236,7 @@ namespace SIGNCAPLib
 	/// <summary>
 	/// .NET view of the IPadBlueEvents source interface; the code names no event of it.
 	/// </summary>
-	[ComVisible(false), TypeLibType((short) 16)]
+	[ComVisible(false), TypeLibType(TypeLibTypeFlags.FHidden)]
 	public interface IPadBlueEvents_Event
 	{
 	}

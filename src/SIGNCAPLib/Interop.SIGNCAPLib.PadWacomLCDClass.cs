@@ -8,7 +8,7 @@ namespace SIGNCAPLib
     /// Class implemented by a registered COM object; each extern member forwards to the COM method
     /// with the matching dispatch id.
     /// </summary>
-    [Guid("1A6A700B-0E84-4A38-956F-5146AEF9C935"), TypeLibType((short) 2), ComImport, ClassInterface((short) 0)]
+    [Guid("1A6A700B-0E84-4A38-956F-5146AEF9C935"), TypeLibType(TypeLibTypeFlags.FCanCreate), ComImport, ClassInterface(ClassInterfaceType.None)]
     public class PadWacomLCDClass : IPadWacomLCD, PadWacomLCD
     {
         [MethodImpl(MethodImplOptions.InternalCall), DispId(1)]

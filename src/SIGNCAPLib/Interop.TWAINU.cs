@@ -8,7 +8,7 @@ namespace SIGNCAPLib
     /// COM scanner class that also raises the events declared by ITwainEvents, exposed through
     /// ITwainEvents_Event for .NET handlers.
     /// </summary>
-    [TypeLibType((short) 2), ComSourceInterfaces(typeof(ITwainEvents)), Guid("3F03DD4B-B3D9-4BA3-96B8-B048C9EB8E59"), ClassInterface((short) 0), ComImport]
+    [TypeLibType(TypeLibTypeFlags.FCanCreate), ComSourceInterfaces(typeof(ITwainEvents)), Guid("3F03DD4B-B3D9-4BA3-96B8-B048C9EB8E59"), ClassInterface(ClassInterfaceType.None), ComImport]
     public class TwainClass : ITwain, Twain, ITwainEvents_Event
     {
         [MethodImpl(MethodImplOptions.InternalCall), DispId(1)]
